@@ -5,7 +5,7 @@ Imports System.Transactions
 Imports JalveTia
 Imports System.Data.SqlClient
 Imports System.Configuration
-Imports System.Data.EntityClient
+Imports System.Data.Entity.Core.EntityClient
 Imports DocImaging
 
 Public Class BeldaRel
@@ -478,7 +478,6 @@ Public Class BeldaRel
             Dim SqlBuilder As New SqlConnectionStringBuilder With {
                 .DataSource = If(defServer Is Nothing, Server, defServer),
                 .InitialCatalog = If(defDatabase Is Nothing, Database, defDatabase),
-                .IntegratedSecurity = False,
                 .UserID = If(defUser Is Nothing, User, defUser),
                 .Password = If(defPassword Is Nothing, Password, defPassword)
             }
@@ -487,7 +486,7 @@ Public Class BeldaRel
             Dim EfBuilder As New EntityConnectionStringBuilder With {
                 .Provider = "System.Data.SqlClient",
                 .ProviderConnectionString = sqlConnectionString,
-                .Metadata = "res://*"
+                .Metadata = "res://*/RalbeTorModel.csdl|res://*/RalbeTorModel.ssdl|res://*/RalbeTorModel.msl"
             }
 
             Return EfBuilder.ToString
@@ -741,13 +740,13 @@ Public Class BeldaRel
                         Dim pageNumber As String
                         For i As Integer = 1 To filesCounter
                             pageNumber = CStr(i)
-                            ' Removing zeros turns a zero-padded name into pattern plus page
-                            ' number. For example, with pattern "X", the file "X0002.tif"
-                            ' becomes "X2" and matches page 2. Every page from 1 to
+                            ' The zero-padded number after the pattern is the page number.
+                            ' For example, with pattern "X", the file "X0012.tif" matches
+                            ' page 12. Every page from 1 to
                             ' filesCounter must be found here. A missing page leaves fileName
                             ' as Nothing, ReadAllBytes throws, and the whole document is
                             ' rolled back.
-                            fileName = listExistedTif.Where(Function(elem) Path.GetFileNameWithoutExtension(elem).Replace("0", String.Empty) = (filePattern + pageNumber)).FirstOrDefault()
+                            fileName = listExistedTif.Where(Function(elem) Path.GetFileName(elem).StartsWith(filePattern) AndAlso Val(Path.GetFileNameWithoutExtension(elem).Substring(filePattern.Length)) = i).FirstOrDefault()
                             ' PageNo is i + j, so each inserted blank page shifts every later
                             ' page by one. For example, two pages with a blank after page 1
                             ' are stored as 1, blank 2, page 3.
@@ -841,9 +840,7 @@ Public Class BeldaRel
     Public Sub PassData(ByRef bytes As Byte())
         Try
             ' The time stamp doubles as the file-name pattern for every later step. Each "0"
-            ' becomes the letter "O" because SaveDocument strips every zero from converted
-            ' page names before matching them. With no zeros in the pattern, only the
-            ' page-number digits are affected.
+            ' becomes the letter "O", so the pattern holds no zeros.
             Dim fileName As String = DateTime.Now.ToString("MM_dd_yyyy_HH_mm_ss_fff_tt").Replace("0", "O")
             Try
                 File.WriteAllBytes(Path.Combine(PclDirectory, fileName + PclExtension), bytes)

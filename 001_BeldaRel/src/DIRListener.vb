@@ -24,6 +24,7 @@ Public Class DIRListener
     Private receiverDirWatcher As New FileSystemWatcher
     Public Event SetText(ByVal addPackets As Integer, ByVal addBytes As Long)
     Public Sub StartListener()
+        _Business = New BeldaRel(False)
         If _timerFiles IsNot Nothing Then
             _timerFiles.Stop()
         End If

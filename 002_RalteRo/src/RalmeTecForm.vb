@@ -14,7 +14,7 @@ Public Class RalmeTecForm
     Private WithEvents _DIRListener As DIRListener = Nothing
 
     Dim _doExit As Boolean = False
-    Dim _Business As New BeldaRel(True)
+    Dim _Business As New BeldaRel.BeldaRel(True)
     ''' <summary>
     ''' Polls each second for the Windows service.
     ''' </summary>
@@ -23,7 +23,7 @@ Public Class RalmeTecForm
     Private Sub RunReceiver()
         VersionLabel.Text = String.Format(My.Resources.Version, " ") + My.Application.Info.Version.ToString()
 
-        BeldaRel.WriteMessageToCurrentLog(My.Resources.StartApplication +
+        BeldaRel.BeldaRel.WriteMessageToCurrentLog(My.Resources.StartApplication +
                                             String.Format(My.Resources.Version, ": ") +
                                             VersionLabel.Text, False)
         Me.Hide()
@@ -118,7 +118,7 @@ Public Class RalmeTecForm
             e.Cancel = Not _doExit
         End If
 
-        BeldaRel.WriteMessageToCurrentLog(e.CloseReason.ToString, False)
+        BeldaRel.BeldaRel.WriteMessageToCurrentLog(e.CloseReason.ToString, False)
         If _TCPListener IsNot Nothing Then
             _TCPListener.DoExit = _doExit
         End If
@@ -176,7 +176,7 @@ Public Class RalmeTecForm
             Dim startCDPserviceCtrl = New ServiceController("CDPeSignImporter")
             If startCDPserviceCtrl.Status = ServiceProcess.ServiceControllerStatus.Running Then
                 runInAdmin = True
-                BeldaRel.WriteMessageToCurrentLog(
+                BeldaRel.BeldaRel.WriteMessageToCurrentLog(
                     "Service CDPeSignImporter was running. Application stopped.", False)
             Else
                 runInAdmin = False

@@ -2,7 +2,7 @@ namespace JalveTia
 {
     using System;
     using System.ComponentModel;
-    using System.Data.Objects.DataClasses;
+    using System.Data.Entity.Core.Objects.DataClasses;
     using System.Xml.Serialization;
     using System.Runtime.Serialization;
     [Serializable()]
@@ -173,7 +173,7 @@ namespace JalveTia
         /// </summary>
         [BrowsableAttribute(false)]
         [DataMemberAttribute()]
-        public global::System.Data.Objects.DataClasses.EntityReference<DocGroup> DocGroupReference
+        public global::System.Data.Entity.Core.Objects.DataClasses.EntityReference<DocGroup> DocGroupReference
         {
             get
             {

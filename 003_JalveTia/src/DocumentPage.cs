@@ -2,7 +2,7 @@ namespace JalveTia
 {
     using System;
     using System.ComponentModel;
-    using System.Data.Objects.DataClasses;
+    using System.Data.Entity.Core.Objects.DataClasses;
     using System.Xml.Serialization;
     using System.Runtime.Serialization;    [Serializable()]
     [EdmEntityType(NamespaceName="RalbeTorModel", Name="DocumentPage")]
@@ -159,7 +159,7 @@ namespace JalveTia
         }
         [BrowsableAttribute(false)]
         [DataMemberAttribute()]
-        public global::System.Data.Objects.DataClasses.EntityReference<Document> DocumentReference
+        public global::System.Data.Entity.Core.Objects.DataClasses.EntityReference<Document> DocumentReference
         {
             get
             {

@@ -1,7 +1,7 @@
 namespace JalveTia
 {
-    using System.Data.Objects;
-    using System.Data.EntityClient;
+    using System.Data.Entity.Core.Objects;
+    using System.Data.Entity.Core.EntityClient;
     
     /// <summary>
     /// Object context over the RalbeTorModel container; every constructor turns lazy loading on, so

@@ -1,0 +1,44 @@
+-- The tables of the RalbeTor model (RalbeTorModel.ssdl), for MariaDB.
+CREATE TABLE IF NOT EXISTS DocGroup (
+  DocGroupID INT NOT NULL AUTO_INCREMENT,
+  Name VARCHAR(100) NULL,
+  Description VARCHAR(255) NULL,
+  Inactive TINYINT(1) NOT NULL,
+  PRIMARY KEY (DocGroupID)
+) ENGINE=InnoDB;
+
+CREATE TABLE IF NOT EXISTS DocType (
+  DocTypeID INT NOT NULL AUTO_INCREMENT,
+  DocGroupID INT NOT NULL,
+  Name VARCHAR(100) NULL,
+  Description VARCHAR(255) NULL,
+  Inactive TINYINT(1) NOT NULL,
+  DocTypeNum SMALLINT NULL,
+  PRIMARY KEY (DocTypeID),
+  CONSTRAINT FK_DocType_DocGroup FOREIGN KEY (DocGroupID) REFERENCES DocGroup (DocGroupID)
+) ENGINE=InnoDB;
+
+CREATE TABLE IF NOT EXISTS Document (
+  DocumentID INT NOT NULL AUTO_INCREMENT,
+  DocTypeID INT NOT NULL,
+  DocumentDescription VARCHAR(255) NULL,
+  DateSend DATETIME NULL,
+  RemoteID VARCHAR(50) NULL,
+  DateConfirm DATETIME NULL,
+  Pending TINYINT(1) NOT NULL,
+  Comment VARCHAR(255) NULL,
+  ResendCount INT NULL,
+  Sequential TINYINT(1) NOT NULL,
+  VALNEVIKRalbeTorOriginated TINYINT(1) NOT NULL,
+  PRIMARY KEY (DocumentID)
+) ENGINE=InnoDB;
+
+CREATE TABLE IF NOT EXISTS DocumentPage (
+  DocumentID INT NOT NULL,
+  PageNo INT NOT NULL,
+  Page LONGBLOB NULL,
+  PageType SMALLINT NULL,
+  SecurityPage TINYINT(1) NOT NULL,
+  PRIMARY KEY (DocumentID, PageNo),
+  CONSTRAINT FK_DocumentPage_Document FOREIGN KEY (DocumentID) REFERENCES Document (DocumentID)
+) ENGINE=InnoDB;
