@@ -108,6 +108,7 @@ Public Class RalmeTecForm
     Private Sub RalmeTecForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         _serviceTimer.Stop()
         _serviceTimer.Dispose()
+        RalmeTecNotifyIcon.Visible = False
     End Sub
 
     Private Sub RalmeTecForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
