@@ -746,7 +746,7 @@ Public Class BeldaRel
                             ' filesCounter must be found here. A missing page leaves fileName
                             ' as Nothing, ReadAllBytes throws, and the whole document is
                             ' rolled back.
-                            fileName = listExistedTif.Where(Function(elem) Path.GetFileName(elem).StartsWith(filePattern) AndAlso Val(Path.GetFileNameWithoutExtension(elem).Substring(filePattern.Length)) = i).FirstOrDefault()
+                            fileName = listExistedTif.Where(Function(elem) Path.GetFileName(elem).StartsWith(filePattern) AndAlso Val(Path.GetFileNameWithoutExtension(elem).Substring(filePattern.Length)) = Val(pageNumber)).FirstOrDefault()
                             ' PageNo is i + j, so each inserted blank page shifts every later
                             ' page by one. For example, two pages with a blank after page 1
                             ' are stored as 1, blank 2, page 3.
