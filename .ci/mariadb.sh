@@ -20,8 +20,6 @@ pid-file=$DATADIR/mysqld.pid
 port=3306
 bind-address=127.0.0.1
 skip-name-resolve
-old-mode=UTF8_IS_UTF8MB3,NO_NULL_COLLATION_IDS
-max_allowed_packet=64M
 [client]
 socket=$DATADIR/mysqld.sock
 CNF
@@ -38,7 +36,9 @@ CNF
 fi
 client="mariadb -u root"
 [ -f "$CNF" ] && client="mariadb --defaults-file=$CNF -u root"
+# MySql.Data 6.9 needs the old UTF-8 and collation behaviour of MariaDB 10.11.
 $client <<SQL
+SET GLOBAL old_mode = 'UTF8_IS_UTF8MB3,NO_NULL_COLLATION_IDS';
 CREATE DATABASE IF NOT EXISTS \`$DB_NAME\`;
 CREATE USER IF NOT EXISTS '$DB_USER'@'localhost' IDENTIFIED BY '$DB_PASSWORD';
 CREATE USER IF NOT EXISTS '$DB_USER'@'127.0.0.1' IDENTIFIED BY '$DB_PASSWORD';
