@@ -35,7 +35,7 @@ CNF
   done
 fi
 client="mariadb -u root"
-[ -f "$CNF" ] && client="mariadb --defaults-file=$CNF -u root"
+[ -S "$DATADIR/mysqld.sock" ] && client="mariadb --defaults-file=$CNF -u root"
 # MySql.Data 6.9 needs the old UTF-8 and collation behaviour of MariaDB 10.11.
 $client <<SQL
 SET GLOBAL old_mode = 'UTF8_IS_UTF8MB3,NO_NULL_COLLATION_IDS';
