@@ -59,11 +59,9 @@ Public Class TCPListener
                     Dim sendThread As New Thread(AddressOf _Business.SendData)
                     sendThread.Start(data)
                 End If
-            Catch ex As ObjectDisposedException
-                ' The listener was stopped.
-                Exit While
-            Catch ex As Sockets.SocketException
-                If Not listener.Server.IsBound Then
+            Catch ex As Exception
+                ' A stopped listener ends the loop; a failed connection is logged.
+                If _doExit OrElse Not listener.Server.IsBound Then
                     Exit While
                 End If
                 _Business.WriteToLog(ex, "TCPListener")

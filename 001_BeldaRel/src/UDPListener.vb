@@ -54,11 +54,9 @@ Public Class UDPListener
                     Dim sendThread As New Thread(AddressOf _Business.SendData)
                     sendThread.Start(data)
                 End If
-            Catch ex As ObjectDisposedException
-                ' The client was closed.
-                Exit While
-            Catch ex As Sockets.SocketException
-                If client.Client Is Nothing OrElse Not client.Client.IsBound Then
+            Catch ex As Exception
+                ' A closed client ends the loop; any other failure is logged.
+                If _doExit OrElse client.Client Is Nothing OrElse Not client.Client.IsBound Then
                     Exit While
                 End If
                 _Business.WriteToLog(ex, "UDPListener")
