@@ -283,13 +283,14 @@ Public Class BeldaRel
                     ' and the RefreshSection calls below are skipped.
                     config.Save(System.Configuration.ConfigurationSaveMode.Full)
                     connectionStringsChanged = True
-                ElseIf config.ConnectionStrings.ConnectionStrings(ConnectionStringName).ConnectionString <> CreateEntityConnectionString() Then
+                Else
                     config.ConnectionStrings.ConnectionStrings(ConnectionStringName).ConnectionString = CreateEntityConnectionString()
                 End If
 
-                ' The Modified save writes only the entries changed above. RefreshSection
-                ' makes the next ConfigurationManager read return the saved values instead of
-                ' cached ones.
+                ' The Modified save writes the entries set above. The connection string is set even
+                ' when unchanged, because a section that is read but not set may be left out.
+                ' RefreshSection makes the next ConfigurationManager read return the saved values
+                ' instead of cached ones.
                 If Not connectionStringsChanged Then
                     'Save the configuration file.
                     config.Save(System.Configuration.ConfigurationSaveMode.Modified)

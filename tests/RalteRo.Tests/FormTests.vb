@@ -53,21 +53,27 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub OkSavesTheSettingsIntoTheConfigFileAndCloses()
+    Public Sub TwoOkSavesWriteTheSettingsAndKeepTheConnectionString()
         Dim configFile As String = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).FilePath
         Dim original As String = File.ReadAllText(configFile)
         Try
-            Dim form As New SettingsForm(New BeldaRel.BeldaRel(True))
-            form.Show()
-            form.PortNumberEntry.Value = Port + 1
-            form.DefaultTypeEntry.Text = "Saved type"
-            form.OKAction.PerformClick()
+            For Each typeName As String In {"Saved type", "Saved again"}
+                Dim form As New SettingsForm(New BeldaRel.BeldaRel(True))
+                form.Show()
+                form.PortNumberEntry.Value = Port + 1
+                form.DefaultTypeEntry.Text = typeName
+                form.OKAction.PerformClick()
+                Assert.True(form.IsDisposed)
+            Next
 
-            Assert.True(form.IsDisposed)
-            Dim saved = XDocument.Load(configFile).Root.Element("appSettings").Elements("add").ToDictionary(Function(e) e.Attribute("key").Value, Function(e) e.Attribute("value").Value)
-            Assert.Equal(CStr(Port + 1), saved("Port"))
-            Assert.Equal("Saved type", saved("DefaultTypeName"))
-            Assert.Equal(Pcl, saved("PCLDirectory"))
+            Dim saved = XDocument.Load(configFile).Root
+            Dim settings = saved.Element("appSettings").Elements("add").ToDictionary(Function(e) e.Attribute("key").Value, Function(e) e.Attribute("value").Value)
+            Assert.Equal(CStr(Port + 1), settings("Port"))
+            Assert.Equal("Saved again", settings("DefaultTypeName"))
+            Assert.Equal(Pcl, settings("PCLDirectory"))
+            Dim connection = saved.Element("connectionStrings")?.Elements("add").SingleOrDefault(Function(e) e.Attribute("name").Value = "ConnectionString")
+            Assert.NotNull(connection)
+            Assert.Equal(New BeldaRel.BeldaRel(True).CreateEntityConnectionString(Server, Database, User, Password), connection.Attribute("connectionString").Value)
         Finally
             File.WriteAllText(configFile, original)
         End Try
