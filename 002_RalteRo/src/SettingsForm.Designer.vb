@@ -574,7 +574,7 @@ Partial Class SettingsForm
         'SettingsForm
         '
         Me.AcceptButton = Me.OKAction
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(12.0!, 30.0!)
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.CancelAction
         Me.ClientSize = New System.Drawing.Size(596, 592)
