@@ -41,10 +41,9 @@ Public Class BeldaRelTests
         Dim business As New BeldaRel.BeldaRel(True)
         BeldaRel.BeldaRel.Log = False
         Try
-            Dim logFile As String = Path.Combine(Log, "RalmeTec_RalbeTor_log_" & Date.Now.ToString("MM_dd_yy") & ".txt")
             BeldaRel.BeldaRel.WriteMessageToCurrentLog("plain message")
             business.WriteToLog(New InvalidOperationException("failure to log"), "the test")
-            Dim text As String = File.ReadAllText(logFile)
+            Dim text As String = File.ReadAllText(TodaysLogFile)
             Assert.Contains("failure to log", text)
             Assert.Contains("the test", text)
             Assert.DoesNotContain("plain message", text)

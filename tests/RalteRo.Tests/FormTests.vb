@@ -17,8 +17,7 @@ Public Class FormTests
         form.Show()
         Using client As New Sockets.TcpClient("127.0.0.1", Port)
         End Using
-        Dim logFile As String = Path.Combine(Log, "RalmeTec_RalbeTor_log_" & Date.Now.ToString("MM_dd_yy") & ".txt")
-        Assert.Contains("CDPeSignImporter started. Version: Version ", File.ReadAllText(logFile))
+        Assert.Contains("CDPeSignImporter started. Version: Version ", File.ReadAllText(TodaysLogFile))
 
         form.OpenToolStripMenuItem.PerformClick()
         Assert.True(form.Visible)

@@ -84,6 +84,15 @@ Public MustInherit Class TestSettings
         Return Directory.GetFiles(NotSent).Any(Function(f) File.ReadAllBytes(f).SequenceEqual(data))
     End Function
 
+    ''' <summary>
+    ''' The day's log file in the log folder, named as BeldaRel writes it.
+    ''' </summary>
+    Public Shared ReadOnly Property TodaysLogFile As String
+        Get
+            Return Path.Combine(Log, "RalmeTec_RalbeTor_log_" & Date.Now.ToString("MM_dd_yy") & ".txt")
+        End Get
+    End Property
+
     Public Shared ReadOnly Property BlankPage As Byte()
         Get
             Return File.ReadAllBytes(Path.Combine(Path.GetDirectoryName(GetType(BeldaRel.BeldaRel).Assembly.Location), "BlankPage.tif"))
