@@ -19,7 +19,8 @@ Public Class BeldaRel
     End Sub
 
     ''' <summary>
-    ''' Sets the shared Log flag for static logging calls; only the value Yes enables it.
+    ''' Sets the shared Log flag and LogPath for static logging calls; only the value Yes enables
+    ''' logging.
     ''' </summary>
     Private Shared Sub ReadSharedSettings()
         Dim sLogValue As String = String.Empty
@@ -29,11 +30,12 @@ Public Class BeldaRel
         Log = sLogValue = SettingValues.Yes
 
         sLogValue = ConfigurationManager.AppSettings(LogPathName)
-        If Log Then
-            If sLogValue Is Nothing OrElse sLogValue.Trim() = String.Empty Then
-                sLogValue = Path.Combine(Assembly.GetExecutingAssembly.Location, LogName)
-            End If
+        ' Errors are logged even with logging off, so a blank path always defaults to the entry
+        ' assembly's directory.
+        If sLogValue Is Nothing OrElse sLogValue.Trim() = String.Empty Then
+            sLogValue = Path.GetDirectoryName(Assembly.GetEntryAssembly.Location)
         End If
+        LogPath = sLogValue
     End Sub
     Public Const ServiceName As String = "CDPeSignImporter"
     Private Const ProtocolName As String = "Protocol"
@@ -364,12 +366,10 @@ Public Class BeldaRel
 
         If name = LogPathName OrElse name = String.Empty Then
             sValue = ConfigurationManager.AppSettings(LogPathName)
-            ' Only when logging is on does a blank path default to the entry assembly's
-            ' directory.
-            If Log Then
-                If sValue Is Nothing OrElse sValue.Trim() = String.Empty Then
-                    sValue = Path.GetDirectoryName(Assembly.GetEntryAssembly.Location)
-                End If
+            ' Errors are logged even with logging off, so a blank path always defaults to the
+            ' entry assembly's directory.
+            If sValue Is Nothing OrElse sValue.Trim() = String.Empty Then
+                sValue = Path.GetDirectoryName(Assembly.GetEntryAssembly.Location)
             End If
             If name = String.Empty Then
                 LogPath = sValue
@@ -1051,8 +1051,13 @@ Public Class BeldaRel
             End If
             If IsDeleteFiles Then
                 ' The input file is deleted whatever the outcome, after any not-sent copy has
-                ' been written from the bytes in memory.
-                My.Computer.FileSystem.DeleteFile(fileName)
+                ' been written from the bytes in memory. A failed delete is logged, so the lock
+                ' below is still released.
+                Try
+                    My.Computer.FileSystem.DeleteFile(fileName)
+                Catch ex As Exception
+                    WriteToLog(ex, "SendPDFData", fileName)
+                End Try
             End If
             Monitor.Exit(Me)
 

@@ -161,8 +161,9 @@ Public Class CPCLConverter
     ''' into text.
     ''' </summary>
     Public Function ConvertFiles(ByVal InFiles() As String, ByVal OutFileName As String) As Integer
+        Dim nID As Integer
         Try
-            Dim nID As Integer, nRes As Integer
+            Dim nRes As Integer
             Dim aux_ = 0
             ' oakBegin returns 0 on failure, so only a positive id is used.
             nID = oakBegin() 'init oak-object
@@ -170,7 +171,7 @@ Public Class CPCLConverter
                 ' Return codes of the option calls are not checked, so a rejected option shows up
                 ' only in the export result.
                 Dim x = oakSetOption(nID, OAK_Options.OAK_Set_Output, 0, aux_, OutFileName, "0")
-                x = oakSetOption(nID, OAK_Options.OAK_Set_DPI, m_iResolutionX, m_iResolutionX, "0", "0")
+                x = oakSetOption(nID, OAK_Options.OAK_Set_DPI, m_iResolutionX, m_iResolutionY, "0", "0")
 
                 x = oakSetOption(nID, OAK_Options.OAK_Set_Compression, m_iCompression, 0, "0", "0")
                 x = oakSetOption(nID, OAK_Options.OAK_Set_ColorDepth, m_iColorDepth, 0, "0", "0")
@@ -186,6 +187,10 @@ Public Class CPCLConverter
                 Return -5
             End If
         Catch ex As Exception
+            ' The conversion object is freed here too when it was created.
+            If nID > 0 Then
+                oakEnd(nID)
+            End If
             Return -5
         End Try
 

@@ -5,7 +5,8 @@ Imports System.Transactions
 
 ''' <summary>
 ''' Queues file paths from the watch directory and sends them one at a time. A path stays queued
-''' until SendPDFData reports success, so a failed send is retried on a later tick.
+''' until SendPDFData reports success, so a failed send is retried after the files queued behind
+''' it.
 ''' </summary>
 Public Class DIRListener
     ''' <summary>
@@ -158,10 +159,16 @@ Public Class DIRListener
         Dim fileName As String = proxy.FileName
 
         RaiseEvent SetText(1, proxy.Bytes.Length)
-        ' Only a successful send removes the path.
+        ' Only a successful send removes the path. A failed one goes to the end of the queue, so
+        ' the files behind it are sent first.
         If _Business.SendPDFData(proxy.Bytes, proxy.FileName) Then
             SyncLock _thisLock
                 _listOfFiles.Remove(fileName)
+            End SyncLock
+        Else
+            SyncLock _thisLock
+                _listOfFiles.Remove(fileName)
+                _listOfFiles.Add(fileName)
             End SyncLock
         End If
         _timerFiles.Start()

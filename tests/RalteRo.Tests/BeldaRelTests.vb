@@ -42,6 +42,8 @@ Public Class BeldaRelTests
         BeldaRel.BeldaRel.Log = False
         Try
             BeldaRel.BeldaRel.WriteMessageToCurrentLog("plain message")
+            ' An unset path is read again from the settings.
+            BeldaRel.BeldaRel.LogPath = Nothing
             business.WriteToLog(New InvalidOperationException("failure to log"), "the test")
             Dim text As String = File.ReadAllText(TodaysLogFile)
             Assert.Contains("failure to log", text)
@@ -49,6 +51,7 @@ Public Class BeldaRelTests
             Assert.DoesNotContain("plain message", text)
         Finally
             BeldaRel.BeldaRel.Log = True
+            BeldaRel.BeldaRel.LogPath = Log
         End Try
     End Sub
 

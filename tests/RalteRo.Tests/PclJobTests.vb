@@ -101,4 +101,22 @@ Public Class PclJobTests
         AssertPages(stored(0), 12, 12)
         Assert.False(TestSettings.IsKeptAsNotSent(job))
     End Sub
+
+    <Fact>
+    Public Sub ConverterKeepsTheVerticalResolutionApartFromTheHorizontal()
+        Dim pclFile As String = Path.Combine(TestSettings.Pcl, "letter.pcl")
+        File.WriteAllBytes(pclFile, PclJob("S"))
+        Dim converter As New BeldaRel.CPCLConverter(BeldaRel.CPCLConverter.OAK_Compression.OAK_COMPRESSION_G4, 300, 200, BeldaRel.CPCLConverter.OAK_ColorDepth.oak_color_1)
+        Try
+            Assert.Equal(0, converter.ConvertFile(pclFile, Path.Combine(TestSettings.Tif, "letter.tif")))
+            ' A letter page is 11 inches high.
+            Using page As New Drawing.Bitmap(Path.Combine(TestSettings.Tif, "letter0001.tif"))
+                Assert.Equal(2550, page.Width)
+                Assert.Equal(2200, page.Height)
+            End Using
+        Finally
+            Array.ForEach(Directory.GetFiles(TestSettings.Tif), AddressOf File.Delete)
+            File.Delete(pclFile)
+        End Try
+    End Sub
 End Class

@@ -11,7 +11,7 @@ Public Class PdfJobTests
     ''' <summary>
     ''' A letter-size PDF with one black square a page, lower on each next page.
     ''' </summary>
-    Private Shared Function SquaresPdf(ByVal pageCount As Integer) As Byte()
+    Friend Shared Function SquaresPdf(ByVal pageCount As Integer) As Byte()
         Dim objects As New List(Of String) From {"<< /Type /Catalog /Pages 2 0 R >>", Nothing}
         Dim kids As New List(Of String)
         For page As Integer = 0 To pageCount - 1
@@ -68,15 +68,37 @@ Public Class PdfJobTests
     End Sub
 
     <Fact>
-    Public Sub FileThatIsNotAPdfEndsInTheNotSentFolder()
+    Public Sub FileThatIsNotAPdfEndsInTheNotSentFolderAndTheNextFileIsStillSent()
         Dim lastId = LastDocumentId()
         Dim listener As New BeldaRel.DIRListener()
         listener.StartListener()
+        ' Delete File off, so the failed file stays in the folder and in the queue.
+        Dim business = DirectCast(GetType(BeldaRel.DIRListener).GetField("_Business", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(listener), BeldaRel.BeldaRel)
+        business.IsDeleteFiles = False
         Dim data = Encoding.ASCII.GetBytes("Not a PDF at all")
-        File.WriteAllBytes(Path.Combine(Watch, "fake.pdf"), data)
+        Dim fake As String = Path.Combine(Watch, "fake.pdf")
+        File.WriteAllBytes(fake, data)
+        Try
+            Assert.True(WaitFor(Function() IsKeptAsNotSent(data)))
+            Assert.Empty(DocumentsAfter(lastId, 0))
 
-        Assert.True(WaitFor(Function() IsKeptAsNotSent(data)))
-        listener.StopListener()
-        Assert.Empty(DocumentsAfter(lastId, 0))
+            File.WriteAllBytes(Path.Combine(Watch, "next.pdf"), SquaresPdf(1))
+            Dim stored = DocumentsAfter(lastId, 60)
+            Assert.Equal("next.pdf", Assert.Single(stored).DocumentDescription)
+        Finally
+            listener.StopListener()
+            File.Delete(fake)
+            File.Delete(Path.Combine(Watch, "next.pdf"))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PdfWhoseFileIsGoneBeforeItsDeleteIsStillStored()
+        Dim lastId = LastDocumentId()
+        Dim business As New BeldaRel.BeldaRel(True)
+        Assert.True(business.IsDeleteFiles)
+
+        Assert.True(business.SendPDFData(SquaresPdf(1), Path.Combine(Watch, "gone.pdf")))
+        Assert.Equal("gone.pdf", Assert.Single(DocumentsAfter(lastId, 0)).DocumentDescription)
     End Sub
 End Class
