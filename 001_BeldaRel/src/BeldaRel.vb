@@ -315,7 +315,7 @@ Public Class BeldaRel
     ''' name, the normalized config value is returned and the properties are left alone, apart
     ''' from ExcludeExtensionsList.
     ''' </summary>
-    Private Function GetValues(Optional ByVal name As String = "") As String
+    Public Function GetValues(Optional ByVal name As String = "") As String
         Dim sValue As String = String.Empty
         If name = ProtocolName OrElse name = String.Empty Then
             sValue = If(ConfigurationManager.AppSettings(ProtocolName), SettingValues.TcpIp)

@@ -29,6 +29,11 @@ Public Class RalmeTecForm
         Me.Hide()
         _serviceTimer.Start()
 
+        ' The listeners of the other protocols are stopped too, so only one listener runs.
+        If _TCPListener IsNot Nothing Then _TCPListener.StopListener()
+        If _UDPListener IsNot Nothing Then _UDPListener.StopListener()
+        If _DIRListener IsNot Nothing Then _DIRListener.StopListener()
+
         If _Business.Protocol = "TCPIP" Then
             ' An existing listener is stopped before restarting, so new settings from the dialog
             ' take effect.
@@ -56,12 +61,13 @@ Public Class RalmeTecForm
         Else
             ' An unknown protocol opens settings and retries until it is valid; Cancel exits the
             ' application.
-            Dim setDlg = New SettingsForm(_Business)
-            If setDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                RunReceiver()
-            Else
-                Application.Exit()
-            End If
+            Using setDlg = New SettingsForm(_Business)
+                If setDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                    RunReceiver()
+                Else
+                    Application.Exit()
+                End If
+            End Using
         End If
     End Sub
 
@@ -128,7 +134,8 @@ Public Class RalmeTecForm
             _UDPListener.DoExit = _doExit
         End If
 
-        If _DIRListener IsNot Nothing Then
+        ' Like the other listeners, the folder is watched on while the window only hides.
+        If _DIRListener IsNot Nothing AndAlso _doExit Then
             _DIRListener.StopListener()
         End If
     End Sub
@@ -139,14 +146,15 @@ Public Class RalmeTecForm
 
     Private Sub RalmeTecForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
-            Dim s = New SettingsForm(_Business)
-            If Not s.InputValidate(SettingsForm.SettingValidation.All) Then
-                s.ShowDialog()
-            End If
-            ' Defaults are created only after the connection test passes.
-            If s.InputValidate(SettingsForm.SettingValidation.TestConnection) Then
-                _Business.CreateDefaultValues()
-            End If
+            Using s = New SettingsForm(_Business)
+                If Not s.InputValidate(SettingsForm.SettingValidation.All) Then
+                    s.ShowDialog()
+                End If
+                ' Defaults are created only after the connection test passes.
+                If s.InputValidate(SettingsForm.SettingValidation.TestConnection) Then
+                    _Business.CreateDefaultValues()
+                End If
+            End Using
             _serviceTimer.Start()
             RunReceiver()
         Catch ex As Exception
@@ -158,10 +166,11 @@ Public Class RalmeTecForm
 
     Private Sub SettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SettingsToolStripMenuItem.Click
         Try
-            Dim setDlg = New SettingsForm(_Business)
-            If setDlg.ShowDialog() = DialogResult.OK Then
-                RunReceiver()
-            End If
+            Using setDlg = New SettingsForm(_Business)
+                If setDlg.ShowDialog() = DialogResult.OK Then
+                    RunReceiver()
+                End If
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, vbCritical)
             _Business.WriteToLog(ex, "SettingsToolStripMenuItem_Click", "")
@@ -174,14 +183,15 @@ Public Class RalmeTecForm
             ' restarted only if the app keeps running.
             _serviceTimer.Stop()
             Dim runInAdmin As Boolean = False
-            Dim startCDPserviceCtrl = New ServiceController("CDPeSignImporter")
-            If startCDPserviceCtrl.Status = ServiceProcess.ServiceControllerStatus.Running Then
-                runInAdmin = True
-                BeldaRel.BeldaRel.WriteMessageToCurrentLog(
-                    "Service CDPeSignImporter was running. Application stopped.", False)
-            Else
-                runInAdmin = False
-            End If
+            Using startCDPserviceCtrl = New ServiceController("CDPeSignImporter")
+                If startCDPserviceCtrl.Status = ServiceProcess.ServiceControllerStatus.Running Then
+                    runInAdmin = True
+                    BeldaRel.BeldaRel.WriteMessageToCurrentLog(
+                        "Service CDPeSignImporter was running. Application stopped.", False)
+                Else
+                    runInAdmin = False
+                End If
+            End Using
 
             If runInAdmin Then
                 ' Set before Close so FormClosing does not cancel the close.
@@ -191,6 +201,8 @@ Public Class RalmeTecForm
                 _serviceTimer.Start()
             End If
         Catch
+            ' A failed status query does not end the polling.
+            _serviceTimer.Start()
         End Try
     End Sub
 

@@ -19,7 +19,10 @@ Public Class SettingsForm
         End If
     End Sub
 
-    Private Sub SaveProperties()
+    ''' <summary>
+    ''' Copies the entries into the business object and, unless copyOnly is set, saves them.
+    ''' </summary>
+    Private Sub SaveProperties(Optional ByVal copyOnly As Boolean = False)
         With _business
             .Server = ServerDBEntry.Text
             .Database = DatabaseEntry.Text
@@ -54,6 +57,9 @@ Public Class SettingsForm
 
             .WatchDirectory = SourceFolderEntry.Text
             .ExcludeExtensions = ExcludeExtentionsEntry.Text
+            If copyOnly Then
+                Exit Sub
+            End If
 
             _business.SaveProperties()
 
@@ -313,11 +319,14 @@ Public Class SettingsForm
     End Sub
 
     Private Sub CancelAction_Click(sender As Object, e As EventArgs) Handles CancelAction.Click
-        ' IsChanged is asked of the business object. The form's entries are copied into it only by
-        ' SaveProperties.
+        ' IsChanged is asked of the business object, so the form's entries are copied into it first.
+        ' Changes that are not saved are replaced by the saved settings again.
+        SaveProperties(True)
         If _business.IsChanged() Then
             If MsgBox(My.Resources.DataChanged, MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 _business.SaveProperties()
+            Else
+                _business.GetValues()
             End If
         End If
 
