@@ -39,9 +39,14 @@ Public Class TCPListener
         listenThread.Start(_listener)
     End Sub
 
+    ''' <summary>
+    ''' The listener is let go before it stops, so its thread sees the stop as soon as it fails.
+    ''' </summary>
     Public Sub StopListener()
-        If _listener IsNot Nothing Then
-            _listener.Stop()
+        Dim stopping As Sockets.TcpListener = _listener
+        _listener = Nothing
+        If stopping IsNot Nothing Then
+            stopping.Stop()
         End If
     End Sub
 
@@ -60,8 +65,8 @@ Public Class TCPListener
                     sendThread.Start(data)
                 End If
             Catch ex As Exception
-                ' A stopped listener ends the loop; a failed connection is logged.
-                If _doExit OrElse Not listener.Server.IsBound Then
+                ' A stopped or replaced listener ends the loop; a failed connection is logged.
+                If _doExit OrElse listener IsNot _listener Then
                     Exit While
                 End If
                 _Business.WriteToLog(ex, "TCPListener")
