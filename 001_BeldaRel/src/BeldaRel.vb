@@ -54,8 +54,7 @@ Public Class BeldaRel
     Private Const ExcludeExtensionsName As String = "ExcludeExtensions"
     Private Const Backslash As String = "\"
     ''' <summary>
-    ''' This is the same "&amp;" prefix written as a literal in CreateSimplexPages and
-    ''' SaveDocument. All three must change together, or blank pages stop matching.
+    ''' The prefix of the blank-page names that CreateSimplexPages builds and SaveDocument matches.
     ''' </summary>
     Private Const SimplePageFlag As String = "&"
     Private Const PclExtension As String = ".pcl"
@@ -108,8 +107,8 @@ Public Class BeldaRel
     Public Property RalbeTorType As String = String.Empty
     Public Property PclDirectory As String = String.Empty
     Public Property TifDirectory As String = String.Empty
-    Private Property RalbeTorGroupId As Integer = -1
-    Private Property RalbeTorTypeId As Integer = -1
+    Private Property RalbeTorGroupId As Integer = Unknown
+    Private Property RalbeTorTypeId As Integer = Unknown
     Public Property ExcludeExtensions As String = String.Empty
     ''' <summary>
     ''' Holds trimmed extensions without dots.
@@ -123,7 +122,7 @@ Public Class BeldaRel
     ''' applied on load therefore do not count as changes.
     ''' </summary>
     Public Function IsChanged() As Boolean
-        If Protocol <> DirectCast(GetValues(ProtocolName), String) Then
+        If Protocol <> GetValues(ProtocolName) Then
             Return True
         End If
 
@@ -131,11 +130,11 @@ Public Class BeldaRel
             Return True
         End If
 
-        If WatchDirectory <> DirectCast(GetValues(WatchDirectoryName), String) Then
+        If WatchDirectory <> GetValues(WatchDirectoryName) Then
             Return True
         End If
 
-        If IsDeleteFiles <> (CType(GetValues(DeleteFilesName), String) = SettingValues.Yes) Then
+        If IsDeleteFiles <> (GetValues(DeleteFilesName) = SettingValues.Yes) Then
             Return True
         End If
 
@@ -143,41 +142,41 @@ Public Class BeldaRel
             Return True
         End If
 
-        If Log <> (CType(GetValues(LogName), String) = SettingValues.Yes) Then
+        If Log <> (GetValues(LogName) = SettingValues.Yes) Then
             Return True
         End If
 
-        If LogPath <> DirectCast(GetValues(LogPathName), String) Then
+        If LogPath <> GetValues(LogPathName) Then
             Return True
         End If
 
-        If NotSendFileDirectory <> DirectCast(GetValues(NotSendFileDirectoryName), String) Then
+        If NotSendFileDirectory <> GetValues(NotSendFileDirectoryName) Then
             Return True
         End If
 
         ' When no connection string is stored, GetValues builds one from the current
         ' properties. A missing entry alone therefore never counts as a change.
-        If CStr(GetValues(ConnectionStringName)) <> CreateEntityConnectionString() Then
+        If GetValues(ConnectionStringName) <> CreateEntityConnectionString() Then
             Return True
         End If
 
-        If RalbeTorGroup <> DirectCast(GetValues(DefaultGroupName), String) Then
+        If RalbeTorGroup <> GetValues(DefaultGroupName) Then
             Return True
         End If
 
-        If RalbeTorType <> DirectCast(GetValues(DefaultTypeName), String) Then
+        If RalbeTorType <> GetValues(DefaultTypeName) Then
             Return True
         End If
 
-        If PclDirectory <> DirectCast(GetValues(PclDirectoryName), String) Then
+        If PclDirectory <> GetValues(PclDirectoryName) Then
             Return True
         End If
 
-        If TifDirectory <> DirectCast(GetValues(TifDirectoryName), String) Then
+        If TifDirectory <> GetValues(TifDirectoryName) Then
             Return True
         End If
 
-        If ExcludeExtensions <> DirectCast(GetValues(ExcludeExtensionsName), String) Then
+        If ExcludeExtensions <> GetValues(ExcludeExtensionsName) Then
             Return True
         End If
         Return False
@@ -429,11 +428,11 @@ Public Class BeldaRel
             ' The list is rebuilt from the ExcludeExtensions property, not from sValue, each
             ' time this branch runs. For example, ".pdf, .TMP" gives {"pdf", "TMP"}, and
             ' Nothing gives one empty entry.
-            ExcludeExtensionsList = If(ExcludeExtensions, String.Empty).Split(","c).ToList().Select(Function(f) f.Trim().Replace(".", "")).ToList()
+            ExcludeExtensionsList = If(ExcludeExtensions, String.Empty).Split(","c).Select(Function(f) f.Trim().Replace(".", "")).ToList()
         End If
 
         If name = ConnectionStringName OrElse name = String.Empty Then
-            sValue = If(ConfigurationManager.ConnectionStrings(ConnectionStringName) IsNot Nothing, DirectCast(ConfigurationManager.ConnectionStrings(ConnectionStringName).ConnectionString, String), String.Empty)
+            sValue = If(ConfigurationManager.ConnectionStrings(ConnectionStringName) IsNot Nothing, ConfigurationManager.ConnectionStrings(ConnectionStringName).ConnectionString, String.Empty)
             ' Only a by-name lookup substitutes a built connection string. A full load leaves
             ' ConnectionString empty when none is stored.
             If name = ConnectionStringName AndAlso sValue = String.Empty Then
@@ -458,7 +457,7 @@ Public Class BeldaRel
     Private Sub SetConnectionParameters()
         Try
             Dim EfBuilder As New EntityConnectionStringBuilder()
-            EfBuilder.Provider = "System.Data.SqlClient"
+            EfBuilder.Provider = ProviderName
 
             EfBuilder.ConnectionString = ConnectionString
             Dim SqlBuilder As New SqlConnectionStringBuilder(EfBuilder.ProviderConnectionString)
@@ -482,11 +481,10 @@ Public Class BeldaRel
                 .UserID = If(defUser Is Nothing, User, defUser),
                 .Password = If(defPassword Is Nothing, Password, defPassword)
             }
-            Dim sqlConnectionString = SqlBuilder.ToString()
 
             Dim EfBuilder As New EntityConnectionStringBuilder With {
-                .Provider = "System.Data.SqlClient",
-                .ProviderConnectionString = sqlConnectionString,
+                .Provider = ProviderName,
+                .ProviderConnectionString = SqlBuilder.ToString(),
                 .Metadata = "res://*/RalbeTorModel.csdl|res://*/RalbeTorModel.ssdl|res://*/RalbeTorModel.msl"
             }
 
@@ -541,7 +539,7 @@ Public Class BeldaRel
                     End If
                     Using writer As StreamWriter = New StreamWriter(sLogFullPath, True)
                         ' "HH" is a 24-hour hour, and "tt" still appends the AM/PM designator.
-                        writer.WriteLine((DateTime.Now.ToString("HH:mm:ss.fff tt") & Space(4)) + message)
+                        writer.WriteLine(DateTime.Now.ToString("HH:mm:ss.fff tt") & Space(4) & message)
                     End Using
                 End SyncLock
             End If
@@ -663,11 +661,10 @@ Public Class BeldaRel
                                 sqlData.AddToDocumentPages(docPageRet)
                             Next
                         Next
-                        Dim aar = sqlData.SaveChanges()
                         ' SaveChanges counts the Document row plus one row per page. For
                         ' example, 3 pages give 4; any other count is only logged, not rolled
                         ' back.
-                        If aar <> pageNo + 1 Then
+                        If sqlData.SaveChanges() <> pageNo + 1 Then
                             WriteToLog(New Exception(My.Resources.Discrepancy), "TransmitPDF")
                         End If
                         ' This is read after SaveChanges, when Entity Framework has filled in
@@ -692,8 +689,8 @@ Public Class BeldaRel
     ''' subdirectories are searched too. searchPatterns must hold at least one entry because the
     ''' first one builds the GetFiles filter.
     ''' </summary>
-    Public Shared Function GetFilesUsingLINQ(ByVal srcDirs() As String, ByVal searchPatterns() As String, Optional ByVal searchOption__1 As SearchOption = SearchOption.AllDirectories) As List(Of String)
-        Return (From dir In srcDirs, f In Directory.GetFiles(dir, "*" + searchPatterns(0) + "*", searchOption__1) Where searchPatterns.ToList().All(Function(item) f.IndexOf(item) >= 0) Order By f Select Path.Combine(dir, f)).ToList()
+    Public Shared Function GetFilesUsingLINQ(ByVal srcDirs() As String, ByVal searchPatterns() As String, Optional ByVal searchOption As SearchOption = SearchOption.AllDirectories) As List(Of String)
+        Return (From dir In srcDirs, f In Directory.GetFiles(dir, "*" + searchPatterns(0) + "*", searchOption) Where searchPatterns.All(Function(item) f.IndexOf(item) >= 0) Order By f Select Path.Combine(dir, f)).ToList()
     End Function
     ''' <summary>
     ''' Deletes every file under folder whose path contains both the name and the extension. One
@@ -756,12 +753,12 @@ Public Class BeldaRel
                                    .PageNo = i + j, .SecurityPage = False, .Page = IO.File.ReadAllBytes(fileName)}
                             sqlData.AddToDocumentPages(docPageRet)
 
-                            ' Blank-page names come from CreateSimplexPages as "&" + pcl name
-                            ' with its extension replaced by page number + ".tif". Stripping
-                            ' the extension gives "&" + pattern + page number. Only the name
-                            ' is matched: no such file exists, and the page content is read
-                            ' from BlankPage.tif.
-                            fileName = listBlankPages.Where(Function(elem) Path.GetFileNameWithoutExtension(elem) = ("&" + filePattern + pageNumber)).FirstOrDefault()
+                            ' Blank-page names come from CreateSimplexPages as SimplePageFlag
+                            ' + pcl name with its extension replaced by page number + ".tif".
+                            ' Stripping the extension gives SimplePageFlag + pattern + page
+                            ' number. Only the name is matched: no such file exists, and the
+                            ' page content is read from BlankPage.tif.
+                            fileName = listBlankPages.Where(Function(elem) Path.GetFileNameWithoutExtension(elem) = (SimplePageFlag + filePattern + pageNumber)).FirstOrDefault()
                             If fileName IsNot Nothing Then
                                 j = j + 1
                                 docPageRet = New DocumentPage With {
@@ -772,10 +769,9 @@ Public Class BeldaRel
                             End If
 
                         Next
-                        Dim aar = sqlData.SaveChanges()
                         ' SaveChanges counts one Document row plus every page row. For
                         ' example, 2 converted pages and 1 blank page give 4.
-                        If aar <> filesCounter + j + 1 Then
+                        If sqlData.SaveChanges() <> filesCounter + j + 1 Then
                             WriteToLog(New Exception(My.Resources.Discrepancy + vbNewLine + String.Format(My.Resources.FileName, ": ", fileName)), "GetDataFromPCL")
                         End If
                         writedDocID = docRet.DocumentID
@@ -803,8 +799,8 @@ Public Class BeldaRel
             If listImages IsNot Nothing AndAlso listImages.Count > 0 Then
                 WriteMessageToCurrentLog(String.Format(My.Resources.CreateBitmapFromPDF, listImages.Count))
                 Dim listTif = New List(Of List(Of Byte()))
-                For Each istImage In listImages
-                    listTif.Add(ImageManager.ConvertImage(istImage))
+                For Each pageImage In listImages
+                    listTif.Add(ImageManager.ConvertImage(pageImage))
 
                 Next
                 If listTif IsNot Nothing AndAlso listTif.Count > 0 Then
@@ -901,7 +897,7 @@ Public Class BeldaRel
                             iPageNumber += 1
                             ' ok so we have a valid page
                             If (pageTypeIndicator = "0") Then
-                                outFile = Replace(Path.Combine(tiffFolder, "&" + sFileName), IO.Path.GetExtension(sFileName), iPageNumber.ToString() + TifExtension, , , CompareMethod.Text)
+                                outFile = Replace(Path.Combine(tiffFolder, SimplePageFlag + sFileName), IO.Path.GetExtension(sFileName), iPageNumber.ToString() + TifExtension, , , CompareMethod.Text)
                                 listImagesFileNames.Add(outFile)
                             Else
                                 iPageNumber += 1
@@ -928,7 +924,7 @@ Public Class BeldaRel
     ''' </summary>
     Private Function PrepareAndTransmitPCL(pclFolder As String, pclFileName As String, tiffFolder As String, tifFileName As String) As Boolean
         Dim rc As Integer
-        Dim iPageCons As Integer
+        Dim newDocID As Integer
         Dim listImagesFileNames As List(Of String)
         'create blank pages
         listImagesFileNames = CreateSimplexPages(pclFolder, pclFileName, tiffFolder)
@@ -942,14 +938,13 @@ Public Class BeldaRel
             ' own error text.
             If rc = 0 Then
                 'create document
-                Dim ret = SaveDocument(tiffFolder, Path.GetFileNameWithoutExtension(tifFileName), listImagesFileNames, iPageCons)
-                ' iPageCons holds the new document ID set by SaveDocument. It stays 0 when no
-                ' document was written.
-                WriteMessageToCurrentLog(String.Format(My.Resources.NewDocCreated, CStr(iPageCons)))
+                Dim ret = SaveDocument(tiffFolder, Path.GetFileNameWithoutExtension(tifFileName), listImagesFileNames, newDocID)
+                ' SaveDocument sets newDocID. It stays 0 when no document was written.
+                WriteMessageToCurrentLog(String.Format(My.Resources.NewDocCreated, newDocID))
 
                 Return ret
             Else
-                WriteMessageToCurrentLog(String.Format(My.Resources.PclConvertorError, tifFileName, CStr(rc), CPCLConverter.GetPclToTiffErrorMessage(rc)), True)
+                WriteMessageToCurrentLog(String.Format(My.Resources.PclConvertorError, tifFileName, rc, CPCLConverter.GetPclToTiffErrorMessage(rc)), True)
                 Return False
             End If
         Catch ex As Exception
@@ -981,7 +976,7 @@ Public Class BeldaRel
 #End Region
 
     Public Sub SendData(ByVal bytesObject As Object)
-        Dim data As Byte() = CType(bytesObject, [Byte]())
+        Dim data As Byte() = CType(bytesObject, Byte())
         Dim bSuccess As Boolean = False
         Try
             ' Locking on the instance makes SendData and SendPDFData on one object run one at

@@ -164,21 +164,20 @@ Public Class CPCLConverter
         Dim nID As Integer
         Try
             Dim nRes As Integer
-            Dim aux_ = 0
             ' oakBegin returns 0 on failure, so only a positive id is used.
             nID = oakBegin() 'init oak-object
             If nID > 0 Then
                 ' Return codes of the option calls are not checked, so a rejected option shows up
                 ' only in the export result.
-                Dim x = oakSetOption(nID, OAK_Options.OAK_Set_Output, 0, aux_, OutFileName, "0")
-                x = oakSetOption(nID, OAK_Options.OAK_Set_DPI, m_iResolutionX, m_iResolutionY, "0", "0")
+                oakSetOption(nID, OAK_Options.OAK_Set_Output, 0, 0, OutFileName, "0")
+                oakSetOption(nID, OAK_Options.OAK_Set_DPI, m_iResolutionX, m_iResolutionY, "0", "0")
 
-                x = oakSetOption(nID, OAK_Options.OAK_Set_Compression, m_iCompression, 0, "0", "0")
-                x = oakSetOption(nID, OAK_Options.OAK_Set_ColorDepth, m_iColorDepth, 0, "0", "0")
+                oakSetOption(nID, OAK_Options.OAK_Set_Compression, m_iCompression, 0, "0", "0")
+                oakSetOption(nID, OAK_Options.OAK_Set_ColorDepth, m_iColorDepth, 0, "0", "0")
                 ' Every input is added to the same object, so all files go into the one output
                 ' file. An empty array still reaches oakExport.
-                For Each File As String In InFiles
-                    x = oakSetOption(nID, OAK_Options.OAK_Set_Input, 0, 0, File, "0")
+                For Each inFile As String In InFiles
+                    oakSetOption(nID, OAK_Options.OAK_Set_Input, 0, 0, inFile, "0")
                 Next
                 nRes = oakExport(nID) 'create tracing-file with trace
                 oakEnd(nID) 'destroy OAK-object nID
@@ -200,8 +199,7 @@ Public Class CPCLConverter
     ''' </summary>
     Public Function ConvertFile(ByVal InFileName As String, ByVal OutFileName As String) As Integer
         Try
-            Dim Files As String() = New String() {InFileName}
-            Return ConvertFiles(Files, OutFileName)
+            Return ConvertFiles({InFileName}, OutFileName)
         Catch ex As Exception
             Return -5
         End Try

@@ -74,7 +74,7 @@ Public Class DIRListener
             ' A RescanTimeout of zero or less disables the rescan. Otherwise it is the interval in
             ' milliseconds.
             If _Business.RescanTimeout > 0 Then
-                _timerRescan = New Timers.Timer() With {.Interval = CDbl(_Business.RescanTimeout), .Enabled = True}
+                _timerRescan = New Timers.Timer() With {.Interval = _Business.RescanTimeout, .Enabled = True}
                 AddHandler _timerRescan.Elapsed, AddressOf _timerRescan_Elapsed
                 _timerRescan.Start()
             End If
@@ -177,10 +177,10 @@ Public Class DIRListener
     Private Sub _timerRescan_Elapsed(sender As Object, e As EventArgs)
         ' Stopped during the scan so a slow directory listing cannot overlap the next tick.
         _timerRescan.Stop()
-        Dim diro As String = _Business.WatchDirectory
-        If Directory.Exists(diro) Then
+        Dim watchDirectory As String = _Business.WatchDirectory
+        If Directory.Exists(watchDirectory) Then
             SyncLock _thisLock
-                For Each item As String In Directory.GetFiles(diro)
+                For Each item As String In Directory.GetFiles(watchDirectory)
                     If _listOfFiles.Where(Function(ByVal itemP As String) itemP = item).FirstOrDefault() Is Nothing And Not _Business.ExcludeExtensionsList.Contains(Path.GetExtension(item).Replace(".", "")) Then
                         _listOfFiles.Add(item)
                     End If
