@@ -34,7 +34,7 @@ Public Class RalmeTecForm
         If _UDPListener IsNot Nothing Then _UDPListener.StopListener()
         If _DIRListener IsNot Nothing Then _DIRListener.StopListener()
 
-        If _Business.Protocol = "TCPIP" Then
+        If _Business.Protocol = BeldaRel.BeldaRel.SettingValues.TcpIp Then
             ' An existing listener is stopped before restarting, so new settings from the dialog
             ' take effect.
             If _TCPListener Is Nothing Then
@@ -44,14 +44,14 @@ Public Class RalmeTecForm
             End If
             _TCPListener.StartListener()
 
-        ElseIf _Business.Protocol = "UDP" Then
+        ElseIf _Business.Protocol = BeldaRel.BeldaRel.SettingValues.Udp Then
             If _UDPListener Is Nothing Then
                 _UDPListener = New UDPListener
             Else
                 _UDPListener.StopListener()
             End If
             _UDPListener.StartListener()
-        ElseIf _Business.Protocol = "DIR" Then
+        ElseIf _Business.Protocol = BeldaRel.BeldaRel.SettingValues.Dir Then
             If _DIRListener Is Nothing Then
                 _DIRListener = New DIRListener
             Else
@@ -146,12 +146,12 @@ Public Class RalmeTecForm
 
     Private Sub RalmeTecForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
-            Using s = New SettingsForm(_Business)
-                If Not s.InputValidate(SettingsForm.SettingValidation.All) Then
-                    s.ShowDialog()
+            Using setDlg = New SettingsForm(_Business)
+                If Not setDlg.InputValidate(SettingsForm.SettingValidation.All) Then
+                    setDlg.ShowDialog()
                 End If
                 ' Defaults are created only after the connection test passes.
-                If s.InputValidate(SettingsForm.SettingValidation.TestConnection) Then
+                If setDlg.InputValidate(SettingsForm.SettingValidation.TestConnection) Then
                     _Business.CreateDefaultValues()
                 End If
             End Using
@@ -182,18 +182,18 @@ Public Class RalmeTecForm
             ' Stopped while checking so a slow status query cannot overlap the next tick, and
             ' restarted only if the app keeps running.
             _serviceTimer.Stop()
-            Dim runInAdmin As Boolean = False
-            Using startCDPserviceCtrl = New ServiceController("CDPeSignImporter")
-                If startCDPserviceCtrl.Status = ServiceProcess.ServiceControllerStatus.Running Then
-                    runInAdmin = True
+            Dim serviceRunning As Boolean = False
+            Using controller = New ServiceController(BeldaRel.BeldaRel.ServiceName)
+                If controller.Status = ServiceProcess.ServiceControllerStatus.Running Then
+                    serviceRunning = True
                     BeldaRel.BeldaRel.WriteMessageToCurrentLog(
                         "Service CDPeSignImporter was running. Application stopped.", False)
                 Else
-                    runInAdmin = False
+                    serviceRunning = False
                 End If
             End Using
 
-            If runInAdmin Then
+            If serviceRunning Then
                 ' Set before Close so FormClosing does not cancel the close.
                 _doExit = True
                 Me.Close()

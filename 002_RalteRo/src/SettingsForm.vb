@@ -38,9 +38,9 @@ Public Class SettingsForm
             If PortSource.Checked Then
                 .Port = Convert.ToInt32(PortNumberEntry.Value)
                 ' Any text other than "UDP", including an empty selection, is saved as TCPIP.
-                .Protocol = If(PortTypeSelection.Text = "UDP", "UDP", "TCPIP")
+                .Protocol = If(PortTypeSelection.Text = "UDP", BeldaRel.BeldaRel.SettingValues.Udp, BeldaRel.BeldaRel.SettingValues.TcpIp)
             ElseIf FolderSource.Checked Then
-                .Protocol = "DIR"
+                .Protocol = BeldaRel.BeldaRel.SettingValues.Dir
                 .IsDeleteFiles = DeleteFileEntry.Checked
                 .RescanTimeout = CType(RescanTimeoutEntry.Value, Integer)
             End If
@@ -53,7 +53,7 @@ Public Class SettingsForm
             .PclDirectory = TemporaryPCLFolderEntry.Text
             .TifDirectory = TemporaryTifFolderEntry.Text
 
-            .ConnectionString = .CreateEntityConnectionString(Nothing, Nothing, Nothing, Nothing)
+            .ConnectionString = .CreateEntityConnectionString()
 
             .WatchDirectory = SourceFolderEntry.Text
             .ExcludeExtensions = ExcludeExtentionsEntry.Text
@@ -91,9 +91,9 @@ Public Class SettingsForm
 
         ' Only a running service is restarted so it picks up the new settings. A stopped service
         ' stays stopped.
-        If (BeldaRel.ServiceControlManager.GetServiceStatus("CDPeSignImporter") = BeldaRel.ServiceControlManager.ServiceState.Running) Then
-            BeldaRel.ServiceControlManager.StopService("CDPeSignImporter")
-            BeldaRel.ServiceControlManager.StartService("CDPeSignImporter")
+        If (BeldaRel.ServiceControlManager.GetServiceStatus(BeldaRel.BeldaRel.ServiceName) = BeldaRel.ServiceControlManager.ServiceState.Running) Then
+            BeldaRel.ServiceControlManager.StopService(BeldaRel.BeldaRel.ServiceName)
+            BeldaRel.ServiceControlManager.StartService(BeldaRel.BeldaRel.ServiceName)
         End If
 
         Cursor = Cursors.Default
@@ -145,13 +145,13 @@ Public Class SettingsForm
             LogValueEntry.Checked = BeldaRel.BeldaRel.Log
             LogFolderEntry.Text = BeldaRel.BeldaRel.LogPath
 
-            If .Protocol = "TCPIP" Then
+            If .Protocol = BeldaRel.BeldaRel.SettingValues.TcpIp Then
                 PortSource.Checked = True
                 PortTypeSelection.SelectedIndex = 0
-            ElseIf .Protocol = "UDP" Then
+            ElseIf .Protocol = BeldaRel.BeldaRel.SettingValues.Udp Then
                 PortSource.Checked = True
                 PortTypeSelection.SelectedIndex = 1
-            ElseIf _business.Protocol = "DIR" Then
+            ElseIf .Protocol = BeldaRel.BeldaRel.SettingValues.Dir Then
                 FolderSource.Checked = True
             Else
                 FolderSource.Checked = True
@@ -161,7 +161,7 @@ Public Class SettingsForm
             DeleteFileEntry.Checked = .IsDeleteFiles
             ' NumericUpDown throws if the value is outside its designer range of 0 to 100000. The
             ' same applies to Port below.
-            RescanTimeoutEntry.Value = CType(.RescanTimeout, Decimal)
+            RescanTimeoutEntry.Value = .RescanTimeout
 
             PortNumberEntry.Value = .Port
 
@@ -243,11 +243,11 @@ Public Class SettingsForm
         ' waits until it returns.
         If (validSource = SettingValidation.All) Or (validSource = SettingValidation.TestConnection) Then
             ' DoConnect returns Nothing on success and the connection error text on failure.
-            Dim ex As String = DoConnect(False)
-            If ex Is Nothing OrElse ex.Length = 0 Then
+            Dim errorDesc As String = DoConnect(False)
+            If errorDesc Is Nothing OrElse errorDesc.Length = 0 Then
                 _testConnectionErrorProvider.SetError(TestDBConnection, String.Empty)
             Else
-                result = SetError(_testConnectionErrorProvider, TestDBConnection, msg:=ex)
+                result = SetError(_testConnectionErrorProvider, TestDBConnection, msg:=errorDesc)
             End If
         End If
 
@@ -338,8 +338,8 @@ Public Class SettingsForm
     End Sub
 
     Private Function DoConnect(Optional showMsg As Boolean = True) As String
-        Dim ex As String = String.Empty
-        If _business.CheckConnection(ServerDBEntry.Text, DatabaseEntry.Text, UserDBEntry.Text, PasswordDBEntry.Text, ex) Then
+        Dim errorDesc As String = String.Empty
+        If _business.CheckConnection(ServerDBEntry.Text, DatabaseEntry.Text, UserDBEntry.Text, PasswordDBEntry.Text, errorDesc) Then
             _testConnectionErrorProvider.SetError(TestDBConnection, String.Empty)
             If showMsg Then
                 MsgBox(My.Resources.ConnectionSucessfully)
@@ -347,12 +347,12 @@ Public Class SettingsForm
 
             Return Nothing
         Else
-            _testConnectionErrorProvider.SetError(TestDBConnection, My.Resources.ErrorConnection & vbNewLine & ex)
+            _testConnectionErrorProvider.SetError(TestDBConnection, My.Resources.ErrorConnection & vbNewLine & errorDesc)
             If showMsg Then
-                MsgBox(My.Resources.ErrorConnection & vbNewLine & ex, MsgBoxStyle.Exclamation)
+                MsgBox(My.Resources.ErrorConnection & vbNewLine & errorDesc, MsgBoxStyle.Exclamation)
             End If
 
-            Return ex
+            Return errorDesc
         End If
     End Function
 
