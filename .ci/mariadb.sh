@@ -45,5 +45,5 @@ CREATE USER IF NOT EXISTS '$DB_USER'@'127.0.0.1' IDENTIFIED BY '$DB_PASSWORD';
 GRANT ALL PRIVILEGES ON \`$DB_NAME\`.* TO '$DB_USER'@'localhost';
 GRANT ALL PRIVILEGES ON \`$DB_NAME\`.* TO '$DB_USER'@'127.0.0.1';
 SQL
-$client "$DB_NAME" < "$here/003_JalveTia/src/RalbeTorModel.sql"
+$client "$DB_NAME" < "$here/JalveTia/src/RalbeTorModel.sql"
 echo "MariaDB is ready: Server 127.0.0.1, Database $DB_NAME, User $DB_USER"
