@@ -29,33 +29,26 @@ Public Class RalmeTecForm
         Me.Hide()
         _serviceTimer.Start()
 
-        ' The listeners of the other protocols are stopped too, so only one listener runs.
+        ' Every existing listener is stopped before the configured one starts, so new settings
+        ' from the dialog take effect and only one listener runs.
         If _TCPListener IsNot Nothing Then _TCPListener.StopListener()
         If _UDPListener IsNot Nothing Then _UDPListener.StopListener()
         If _DIRListener IsNot Nothing Then _DIRListener.StopListener()
 
         If _Business.Protocol = BeldaRel.BeldaRel.SettingValues.TcpIp Then
-            ' An existing listener is stopped before restarting, so new settings from the dialog
-            ' take effect.
             If _TCPListener Is Nothing Then
                 _TCPListener = New TCPListener
-            Else
-                _TCPListener.StopListener()
             End If
             _TCPListener.StartListener()
 
         ElseIf _Business.Protocol = BeldaRel.BeldaRel.SettingValues.Udp Then
             If _UDPListener Is Nothing Then
                 _UDPListener = New UDPListener
-            Else
-                _UDPListener.StopListener()
             End If
             _UDPListener.StartListener()
         ElseIf _Business.Protocol = BeldaRel.BeldaRel.SettingValues.Dir Then
             If _DIRListener Is Nothing Then
                 _DIRListener = New DIRListener
-            Else
-                _DIRListener.StopListener()
             End If
             _DIRListener.StartListener()
         Else
