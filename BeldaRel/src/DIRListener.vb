@@ -159,18 +159,14 @@ Public Class DIRListener
         Dim fileName As String = proxy.FileName
 
         RaiseEvent SetText(1, proxy.Bytes.Length)
-        ' Only a successful send removes the path. A failed one goes to the end of the queue, so
-        ' the files behind it are sent first.
-        If _Business.SendPDFData(proxy.Bytes, proxy.FileName) Then
-            SyncLock _thisLock
-                _listOfFiles.Remove(fileName)
-            End SyncLock
-        Else
-            SyncLock _thisLock
-                _listOfFiles.Remove(fileName)
+        Dim sent As Boolean = _Business.SendPDFData(proxy.Bytes, proxy.FileName)
+        SyncLock _thisLock
+            _listOfFiles.Remove(fileName)
+            ' A failed send goes to the end of the queue, so the files behind it are sent first.
+            If Not sent Then
                 _listOfFiles.Add(fileName)
-            End SyncLock
-        End If
+            End If
+        End SyncLock
         _timerFiles.Start()
     End Sub
 
